@@ -38,7 +38,13 @@ Public Class Form1
             ' The relative name resolves against the current directory, as in Button2_Click; each
             ' recording overwrites the file.
             Writer = New WaveFileWriter(FileName, Wave.WaveFormat)
-            Wave.StartRecording() 'Начинаем запись
+            Try
+                Wave.StartRecording() 'Начинаем запись
+            Catch
+                ' Without a microphone the file is released, so that the next attempt can open it.
+                Writer.Close()
+                Throw
+            End Try
             Button1.Text = "Остановить запись"
             Button2.Enabled = False
             Record = True
@@ -57,6 +63,16 @@ Public Class Form1
             Writer = Nothing
         End If
         Record = False
+    End Sub
+
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If Record = True Then
+            ' The window can't take the capture's late events, so the recording is stopped and Mic.wav
+            ' completed here.
+            RemoveHandler Wave.DataAvailable, AddressOf Wave_DataAvailable
+            RemoveHandler Wave.RecordingStopped, AddressOf Wave_RecordingStopped
+            Wave_RecordingStopped(Wave, EventArgs.Empty)
+        End If
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
